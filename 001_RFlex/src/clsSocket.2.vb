@@ -18,7 +18,7 @@ Public Class clsSocketNotifier
     Public oCaller As clsSocket
 End Class
 
-Public Class clsSocket
+Partial Public Class clsSocket
 
     Private moSocket As Socket
 

@@ -28,7 +28,7 @@ Public Class frmMain
         Dim nCnt As Integer
         Dim nLineHeight As Integer
         Dim nCharWidth As Integer
-        Dim nStyle As Integer
+        Dim nStyle As FontStyle
         m_oLogon = oLogon
         'This call is required by the Windows Form Designer.
         InitializeComponent()

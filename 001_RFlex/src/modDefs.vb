@@ -145,6 +145,8 @@ Module modDefs
         enSocketNotConnected    '8
         enOperationFailed       '9
         enUserRequestedLogoff   '10
+        enErrLogOff             '11
+        enErrStatusData         '12
     End Enum
 
 End Module

@@ -134,6 +134,10 @@ Module modGlobals
 
     End Function
 
+    Function GetSysTime() As String
+        Return Now.ToString("yyyy-MM-dd HH:mm:ss")
+    End Function
+
     Sub SetSysDtTm(ByVal dtCurrDtTm As DateTime)
         Dim objDevDtTm As DeviceDateTime
         objDevDtTm = New DeviceDateTime
