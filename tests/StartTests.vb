@@ -6,13 +6,16 @@ Public Class StartTests
 
     <Fact>
     Public Sub LogonScreenShowsProductIdAndNoLicence()
-        File.Delete("\File Store\RFlex\RFlexLicense.txt")
-        Dim oLogon As New frmLogon()
-        oLogon.Show()
-        Assert.Equal("Product ID: " & New UuidWrapper().GetSer(), oLogon.lblProductID.Text)
-        Assert.Equal("License #: Not Licensed", oLogon.lblLicense.Text)
-        Assert.StartsWith("RFlex Version ", oLogon.lblTitle.Text)
-        oLogon.Close()
+        HostSession.OnOwnThread(
+            Sub()
+                File.Delete("\File Store\RFlex\RFlexLicense.txt")
+                Dim oLogon As New frmLogon()
+                oLogon.Show()
+                Assert.Equal("Product ID: " & New UuidWrapper().GetSer(), oLogon.lblProductID.Text)
+                Assert.Equal("License #: Not Licensed", oLogon.lblLicense.Text)
+                Assert.StartsWith("RFlex Version ", oLogon.lblTitle.Text)
+                oLogon.Close()
+            End Sub)
     End Sub
 
     <Fact>
@@ -22,13 +25,16 @@ Public Class StartTests
 
     <Fact>
     Public Sub UuidTestButtonShowsTheDeviceUuid()
-        Using oCloser As New FormCloser()
-            Dim oLogon As New frmLogon()
-            oLogon.Show()
-            oLogon.BtnUuidTest.Visible = True
-            oLogon.BtnUuidTest.PerformClick()
-            Assert.Equal({s_strMachineId}, oCloser.Shown)
-            oLogon.Close()
-        End Using
+        HostSession.OnOwnThread(
+            Sub()
+                Using oCloser As New FormCloser()
+                    Dim oLogon As New frmLogon()
+                    oLogon.Show()
+                    oLogon.BtnUuidTest.Visible = True
+                    oLogon.BtnUuidTest.PerformClick()
+                    Assert.Equal({s_strMachineId}, oCloser.Shown)
+                    oLogon.Close()
+                End Using
+            End Sub)
     End Sub
 End Class

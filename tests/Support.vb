@@ -59,10 +59,9 @@ Public Class HostSession
                                           Requests.Add(strRequest)
                                       End SyncLock
                                   End Sub
-        oHost.Start()
+        If strAScreens.Length > 0 Then oHost.Start()
         WriteConfig(nPort)
-        ' A thread of its own gives the session a message queue that no earlier Exit has ended.
-        Dim oThread As New Thread(
+        OnOwnThread(
             Sub()
                 Logon = New frmLogon()
                 AddHandler Logon.Shown, Sub() Logon.BeginInvoke(New MethodInvoker(
@@ -78,11 +77,24 @@ Public Class HostSession
                     End Sub))
                 Application.Run(Logon)
             End Sub)
-        oThread.Start()
-        oThread.Join()
         oHost.Stop()
         Closer.Dispose()
         If oError IsNot Nothing Then Throw New Exception("session step failed", oError)
+    End Sub
+
+    ' Runs forms on a thread of their own, whose message queue no earlier Application.Exit has ended.
+    Public Shared Sub OnOwnThread(ByVal oAction As Action)
+        Dim oError As Exception = Nothing
+        Dim oThread As New Thread(Sub()
+                                      Try
+                                          oAction()
+                                      Catch ex As Exception
+                                          oError = ex
+                                      End Try
+                                  End Sub)
+        oThread.Start()
+        If Not oThread.Join(60000) Then Throw New TimeoutException("the forms did not end")
+        If oError IsNot Nothing Then Throw New Exception("failed on the forms' thread", oError)
     End Sub
 
     ' A key down as the device delivers it to the program's key handler.

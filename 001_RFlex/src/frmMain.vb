@@ -112,7 +112,8 @@ Public Class frmMain
 
         If nError <> enOpStatus.enOperationSuccess Then
             DisplayError(nError)
-            LogOff()
+            ' Load runs inside Show, which shows the form again after a Hide here, so log off after it.
+            BeginInvoke(New MethodInvoker(AddressOf LogOff))
         End If
 
 
@@ -666,7 +667,7 @@ Public Class frmMain
     End Function
 
     Private Sub DisplayError(ByVal nError As enOpStatus)
-
+        MsgBox("Host communication failed: " & nError.ToString(), MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "RFlex Message")
     End Sub
 
     Private Sub ClearDisplay()
