@@ -23,6 +23,7 @@ Public Class clsRFlexTextBox
     Private m_bInhibitMask As Byte
     Private m_bIsARLActive As Boolean
     Private m_bIsActive As Boolean
+    Private m_oScanner As Scanner.BarcodeScanner
 #Region "Properties"
     Public Property IsAutoReturnActive()
         Get
@@ -45,7 +46,7 @@ Public Class clsRFlexTextBox
             Return m_bScannerActive
         End Get
         Set(ByVal Value)
-            m_bScannerActive = False
+            m_bScannerActive = Value
         End Set
     End Property
 #End Region
@@ -55,15 +56,36 @@ Public Class clsRFlexTextBox
         m_TextBox = Me
         m_oFormMain = oForm
         m_bScannerActive = False
+        m_oScanner = New Scanner.BarcodeScanner
+        AddHandler m_oScanner.ReadComplete, AddressOf HandleScan
     End Sub
     Private Sub HandleScan(ByVal o As Object, ByVal e As System.EventArgs)
+        Dim oScan As Scanner.ScanEventArgs = CType(e, Scanner.ScanEventArgs)
+        Dim strData As String
 
+        If IsScannerActive Then
+            ' Drop the symbology's characters from the front and the end of the data.
+            strData = Mid(oScan.Data, m_nBeginDrops(oScan.Symbology) + 1)
+            strData = Microsoft.VisualBasic.Left(strData, Math.Max(0, Len(strData) - m_nEndDrops(oScan.Symbology)))
+            Me.Text = strData
+            ProcessKeyPress(HK_SCAN)
+        End If
     End Sub
     Public Function SetScanLength(ByVal nMin As Integer, ByVal nMax As Integer)
-
+        m_oScanner.SetLength(nMin, nMax)
     End Function
+    ''' <summary>
+    ''' strCmd: 1-2 symbology (GEN_ code), 3 on/off flag, 4-5 characters dropped from the front and
+    ''' 6-7 from the end of that symbology's data.
+    ''' </summary>
     Public Function ConfigureScanner(ByVal strCmd As String, ByVal bState As Boolean) As Int32
+        Dim nSymbology As Integer = CInt(Mid(strCmd, 1, 2))
 
+        m_nBeginDrops(nSymbology) = CInt(Mid(strCmd, 4, 2))
+        m_nEndDrops(nSymbology) = CInt(Mid(strCmd, 6, 2))
+        m_oScanner.EnableSymbology(nSymbology, bState)
+
+        Return 0
     End Function
 
     ' Instance methods associated with this TextBox
