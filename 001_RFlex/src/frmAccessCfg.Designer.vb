@@ -74,7 +74,7 @@ Partial Public Class frmAccessCfg
         'lblTitle
         '
         Me.lblTitle.Font = New System.Drawing.Font("Tahoma", 11.25!, System.Drawing.FontStyle.Bold)
-        Me.lblTitle.Size = New System.Drawing.Size(224, 16)
+        Me.lblTitle.Size = New System.Drawing.Size(224, 18)
         Me.lblTitle.Text = "RFlex Client Version x.x.x"
         Me.lblTitle.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
@@ -82,7 +82,7 @@ Partial Public Class frmAccessCfg
         '
         Me.lblPassword.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular)
         Me.lblPassword.Location = New System.Drawing.Point(16, 88)
-        Me.lblPassword.Size = New System.Drawing.Size(80, 16)
+        Me.lblPassword.Size = New System.Drawing.Size(80, 19)
         Me.lblPassword.Text = "Password:"
         '
         'txtPassword

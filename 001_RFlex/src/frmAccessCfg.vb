@@ -45,7 +45,7 @@ Public Class frmAccessCfg
 
     End Sub
 
-    Private Sub txtPassword_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtPassword_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPassword.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             ProcessPassword()

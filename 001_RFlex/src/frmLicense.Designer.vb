@@ -115,7 +115,7 @@ Partial Class frmLicense
         'lblTitle
         '
         Me.lblTitle.Font = New System.Drawing.Font("Tahoma", 11.25!, System.Drawing.FontStyle.Bold)
-        Me.lblTitle.Size = New System.Drawing.Size(224, 16)
+        Me.lblTitle.Size = New System.Drawing.Size(224, 18)
         Me.lblTitle.Text = "RFlex Client Version x.x.x"
         Me.lblTitle.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '

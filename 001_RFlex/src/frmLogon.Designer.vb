@@ -110,7 +110,7 @@ Partial Class frmLogon
         '
         Me.LblBrisano.Font = New System.Drawing.Font("Tahoma", 11.25!, System.Drawing.FontStyle.Bold)
         Me.LblBrisano.Location = New System.Drawing.Point(136, 72)
-        Me.LblBrisano.Size = New System.Drawing.Size(88, 16)
+        Me.LblBrisano.Size = New System.Drawing.Size(88, 18)
         Me.LblBrisano.Text = "Brisano"
         '
         'Panel0
@@ -143,7 +143,7 @@ Partial Class frmLogon
         '
         Me.lblProductID.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular)
         Me.lblProductID.Location = New System.Drawing.Point(0, 32)
-        Me.lblProductID.Size = New System.Drawing.Size(224, 12)
+        Me.lblProductID.Size = New System.Drawing.Size(224, 14)
         Me.lblProductID.Text = "1234"
         Me.lblProductID.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
@@ -151,7 +151,7 @@ Partial Class frmLogon
         '
         Me.lblLicense.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular)
         Me.lblLicense.Location = New System.Drawing.Point(0, 48)
-        Me.lblLicense.Size = New System.Drawing.Size(224, 12)
+        Me.lblLicense.Size = New System.Drawing.Size(224, 14)
         Me.lblLicense.Text = "1234"
         Me.lblLicense.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
@@ -159,7 +159,7 @@ Partial Class frmLogon
         '
         Me.LblLicenseTo.Font = New System.Drawing.Font("Tahoma", 11.25!, System.Drawing.FontStyle.Italic)
         Me.LblLicenseTo.Location = New System.Drawing.Point(0, 72)
-        Me.LblLicenseTo.Size = New System.Drawing.Size(224, 16)
+        Me.LblLicenseTo.Size = New System.Drawing.Size(224, 18)
         Me.LblLicenseTo.Text = "Licensed to:"
         Me.LblLicenseTo.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
@@ -173,7 +173,7 @@ Partial Class frmLogon
         'lblTitle
         '
         Me.lblTitle.Font = New System.Drawing.Font("Tahoma", 11.25!, System.Drawing.FontStyle.Bold)
-        Me.lblTitle.Size = New System.Drawing.Size(224, 16)
+        Me.lblTitle.Size = New System.Drawing.Size(224, 18)
         Me.lblTitle.Text = "RFlex Client Version x.x.x"
         Me.lblTitle.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
