@@ -11,7 +11,7 @@ Imports System.Runtime.InteropServices
 Public Class clsClock
 
 #Region "Member Variables"
-    Private m_WakeUpHandle As Mutex
+    Private m_WakeUpHandle As AutoResetEvent
     Private m_ExitHandle As Mutex
     Private m_Thread As Thread
 
@@ -25,7 +25,7 @@ Public Class clsClock
 #Region "Public Methods"
     Public Sub New()
 
-        m_WakeUpHandle = New Mutex(False)
+        m_WakeUpHandle = New AutoResetEvent(False)
         m_ExitHandle = New Mutex(False)
 
         m_Thread = New Thread(AddressOf Run)
@@ -38,15 +38,16 @@ Public Class clsClock
     Public Sub WakeUp()
         ' Nothing happens until the constructor has started the thread.
         If m_bThrdCreated Then
-            m_WakeUpHandle.ReleaseMutex()
+            m_WakeUpHandle.Set()
         End If
     End Sub
 
     Public Sub shutDown()
         If Not (m_bThrdExit) Then
-            ' Wake up the thread one last time to set its exit handle.  
+            ' Set the exit flag, then wake up the thread one last time so that it sees it.
             ' This is to be on the safe side in case the thread was asleep
             ' when this function was called.
+            m_bThrdExit = True
             WakeUp()
 
         End If
@@ -58,9 +59,9 @@ Public Class clsClock
 
     Private Sub Run()
 
-        ' The loop checks m_bThrdExit and then blocks on the wake-up mutex on each pass.
+        ' The loop checks m_bThrdExit and then blocks on the wake-up event on each pass.
         While Not (m_bThrdExit)
-            ' Wait on the wake-up mutex
+            ' Wait on the wake-up event
             m_WakeUpHandle.WaitOne()
 
             SetSysDtTm(Now)
