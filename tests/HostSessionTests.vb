@@ -37,8 +37,12 @@ Public Class HostSessionTests
                                                   Assert.Equal("*"c, s.Main.m_txtInput.PasswordChar)
                                                   s.Main.m_txtInput.Text = "AB"
                                                   s.Press(13)
-                                              End Sub, "AD02D051000020500N", "AD02D051030010500N", "AD02D051060010500Y")
-        Assert.Equal({"00100SN2112", "00100SN21AB", "00100SN21ab"}, oSession.Requests.Skip(2))
+                                                  Assert.False(s.Press(Asc("b"))) ' letters: lower case passes
+                                                  s.Press(13)
+                                                  Assert.False(s.Press(65)) ' no punctuation: letters pass, "-" (VK_OEM_MINUS) is refused
+                                                  Assert.True(s.Press(189))
+                                              End Sub, "AD02D051000020500N", "AD02D051030010500N", "AD02D051060010500Y", "AD02D051020000500N", "AD02D051040000500N")
+        Assert.Equal({"00100SN2112", "00100SN21AB", "00100SN21ab", "00100SN21"}, oSession.Requests.Skip(2))
     End Sub
 
     <Fact>

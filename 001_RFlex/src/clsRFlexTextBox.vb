@@ -426,7 +426,7 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = False
                         End If
                     Case "2" 'letters
-                        If Not (nKeyCode > 64 And nKeyCode < 91) Or nKeyCode > 96 And nKeyCode < 123 Or nKeyCode = 32 Then
+                        If Not (nKeyCode > 64 And nKeyCode < 91 Or nKeyCode > 96 And nKeyCode < 123 Or nKeyCode = 32) Then
                             'AUDIO
                             oAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
@@ -442,7 +442,7 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = False
                         End If
                     Case "4" 'nopunct
-                        If Not (nKeyCode > 64 And nKeyCode < 91) Or nKeyCode > 96 And nKeyCode < 123 Then
+                        If nKeyCode > 47 And nKeyCode < 58 Or nKeyCode > 64 And nKeyCode < 91 Or nKeyCode > 96 And nKeyCode < 123 Then
                             bKeyNullOut = True
                         Else
                             'AUDIO
