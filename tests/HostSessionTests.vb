@@ -46,12 +46,13 @@ Public Class HostSessionTests
     End Sub
 
     <Fact>
-    Public Sub MenuChoiceAndMenuHotKeySendTheItem()
+    Public Sub MenuChoiceAndMenuHotKeySendTheItemAndStopThePoll()
         Dim oSession As New HostSession(4204, Sub(s)
                                                   s.Main.m_lstMenuBox.SelectedIndex = 1
                                                   s.Press(13)
                                                   s.Press(112)
-                                              End Sub, "AD02T011Fruit~M0305000Apples;Pears;Plums", "AD02M0305000Apples;Pears~CHKS 187")
+                                                  s.WaitForRequests(5, 2)
+                                              End Sub, "AD02T011Fruit~M0305000Apples;Pears;Plums~CPOL 0001", "AD02M0305000Apples;Pears~CHKS 187")
         Assert.Equal({"00100SA2102Pears", "00100SE2118701Apples"}, oSession.Requests.Skip(2))
     End Sub
 

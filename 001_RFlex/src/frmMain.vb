@@ -806,6 +806,8 @@ Public Class frmMain
     Private Sub HandleMenuSelection(ByVal nKeyCode As Integer) Handles m_lstMenuBox.HotKey
         Dim strUserInput As String
 
+        m_oPolTimer.Enabled = False
+
         If nKeyCode = 13 Then
             strUserInput = gstrUnitID & m_strAppNo & "SA21" & Zero_Fill(m_lstMenuBox.SelectedIndex + 1, 2) & m_lstMenuBox.SelectedItem
 
