@@ -225,7 +225,7 @@ Public Class frmLogon
     Public Shared Sub Main()
         ' The check finds a running copy by its window title, so it works only while the
         ' constructor keeps Me.Text set to "RFlex".
-        Dim intMe As Integer = FindWindow(Nothing, "RFlex".ToCharArray)
+        Dim intMe As Integer = FindWindow(Nothing, ("RFlex" & Chr(0)).ToCharArray)
         If (intMe <> 0) Then
             ' hay otra instancia ejecutando. 
             ' muevo adelante y salgo

@@ -250,7 +250,7 @@ Public Class frmMain
                         If nCmdCnt <> 0 Then
                             BuildScreen(strACmds, nCmdCnt)
                         Else
-                            nCmdCnt = enOpStatus.enErrStatusData
+                            Return enOpStatus.enErrStatusData
                         End If
 
 
@@ -260,7 +260,7 @@ Public Class frmMain
                         If nCmdCnt <> 0 Then
                             BuildScreen(strACmds, nCmdCnt)
                         Else
-                            nCmdCnt = enOpStatus.enErrStatusData
+                            Return enOpStatus.enErrStatusData
                         End If
 
 
