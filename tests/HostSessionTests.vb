@@ -120,10 +120,30 @@ Public Class HostSessionTests
         Dim oSocket As New clsSocket()
         Dim strResponse As String = Nothing
         Assert.Equal(1, oSocket.Init("1.2.3", 4100))
+        Assert.Equal(1, oSocket.Init("10.1.x.3", 4100))
         Assert.Equal(6, oSocket.Init("127.0.0.1", 15000))
         Assert.Equal(0, oSocket.Init("127.0.0.1", 4211))
         Using oCloser As New FormCloser()
             Assert.Equal(2, oSocket.Transact("00100X061", strResponse))
         End Using
+        Assert.Equal(0, oSocket.Close())
+    End Sub
+
+    <Fact>
+    Public Sub AHostThatClosesWithoutAReplyEndsTheExchange()
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 4212)
+        oListener.Start()
+        Task.Run(Sub()
+                     Using oClient As Net.Sockets.TcpClient = oListener.AcceptTcpClient()
+                         Dim aFrame() As Byte = New IO.BinaryReader(oClient.GetStream()).ReadBytes(15) ' the whole X061 frame
+                     End Using
+                 End Sub)
+        Dim oSocket As New clsSocket()
+        Dim strResponse As String = Nothing
+        oSocket.Init("127.0.0.1", 4212)
+        Dim oExchange As Task(Of Integer) = Task.Run(Function() oSocket.Transact("00100X061", strResponse))
+        Assert.True(oExchange.Wait(5000))
+        Assert.Equal(9, oExchange.Result)
+        oListener.Stop()
     End Sub
 End Class

@@ -39,8 +39,8 @@ Partial Public Class clsSocket
 #Region " Public Methods "
 
     ''' <summary>
-    ''' Returns 0 after shutdown, or 9 when there is no socket yet. Only NullReferenceException is
-    ''' caught here.
+    ''' Returns 0 after shutdown, or 9 when there is no socket yet. A socket that never connected
+    ''' is closed without a shutdown.
     ''' </summary>
     Public Function Close() As Integer
 
@@ -50,6 +50,8 @@ Partial Public Class clsSocket
         Catch oException As NullReferenceException
             moSocket = Nothing
             Return 9
+        Catch oException As SocketException
+            moSocket.Close()
         End Try
 
         Return 0
@@ -277,6 +279,10 @@ Partial Public Class clsSocket
                 'Release semaphore
                 ReceiveDone.Set()
 
+            Else
+                ' The host closed the connection without a reply.
+                oStub.oCaller.mstrDataFromHost = ""
+                ReceiveDone.Set()
             End If
 
         Catch oException As Exception

@@ -77,8 +77,12 @@ Module modGlobals
 
                 If UBound(stAReply) = 3 Then
                     ' The first octet must be 1 to 255 and the others 0 to 255. And evaluates
-                    ' every comparison, not just until the first false one.
-                    bValid = CType(stAReply(0), Double) > 0 And CType(stAReply(1), Double) >= 0 And CType(stAReply(2), Double) >= 0 And CType(stAReply(3), Double) >= 0 And CType(stAReply(0), Double) <= 255 And CType(stAReply(1), Double) <= 255 And CType(stAReply(2), Double) <= 255 And CType(stAReply(3), Double) <= 255
+                    ' every comparison, not just until the first false one. A part that is not a
+                    ' number leaves the address invalid.
+                    Try
+                        bValid = CType(stAReply(0), Double) > 0 And CType(stAReply(1), Double) >= 0 And CType(stAReply(2), Double) >= 0 And CType(stAReply(3), Double) >= 0 And CType(stAReply(0), Double) <= 255 And CType(stAReply(1), Double) <= 255 And CType(stAReply(2), Double) <= 255 And CType(stAReply(3), Double) <= 255
+                    Catch ex As InvalidCastException
+                    End Try
                 End If
 
             End If
