@@ -49,6 +49,24 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
+    Public Sub ABadPortNeitherErasesTheSavedFileNorKeepsItOpen()
+        HostSession.OnOwnThread(
+            Sub()
+                HostSession.WriteConfig(4100)
+                Using oCloser As New FormCloser()
+                    Dim oForm As New frmConfig()
+                    Assert.True(oForm.ReadConfigFile(USER_FILE))
+                    oForm.txtPort.Text = "41x0"
+                    Assert.False(oForm.WriteConfigFile())
+                    Assert.Contains("Port;4100", File.ReadAllLines(USER_FILE))
+                    File.WriteAllText(USER_FILE, "Port;41x0")
+                    Assert.False(oForm.ReadConfigFile(USER_FILE))
+                    HostSession.WriteConfig(4100) ' the failed read left the file closed
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MissingUserFileFallsBackToTheDefault()
         HostSession.OnOwnThread(
             Sub()

@@ -27,8 +27,7 @@ Public Class frmConfig
     End Sub
 
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
-        WriteConfigFile()
-        Me.Close()
+        If WriteConfigFile() Then Me.Close()
     End Sub
 
     Private Sub frmConfig_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -98,6 +97,7 @@ Public Class frmConfig
             MsgBox("File does not exist for \File Store\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
             ReadConfigFile = False
         Catch
+            If Not sr Is Nothing Then sr.Close()
             MsgBox("Failed to open \File Store\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
             ReadConfigFile = False
         End Try
@@ -106,6 +106,8 @@ Public Class frmConfig
     Public Function WriteConfigFile() As Boolean
         Dim sr As StreamWriter = Nothing
         Try
+            ' The port is converted before the file is opened for overwrite, so a bad one leaves it as it was.
+            gnHostPort = CInt(txtPort.Text)
             sr = New StreamWriter("\File Store\RFlex\RFlexConfig.txt", False)
         Catch e As DirectoryNotFoundException
             MsgBox("Directory does not exist for \File Store\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
@@ -114,19 +116,18 @@ Public Class frmConfig
             MsgBox("Failed to write to config file \File Store\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
             WriteConfigFile = False
         End Try
-        ' If the writer was not created, sr is Nothing. The globals are still updated, then the
-        ' first WriteLine throws and the function returns False.
+        ' If the writer was not created, sr is Nothing. The address, timeout and unit id are still
+        ' updated, then the first WriteLine throws and the function returns False.
         Try
             gstrHostAddress = txtIP1.Text + "." + txtIP2.Text + "." + txtIP3.Text + "." + txtIP4.Text
-            gnHostPort = CInt(txtPort.Text)
             gstrTimeout = txtTimeout.Text
-            gstrUnitID = txtUnitId.Text
+            gstrUnitID = Zero_Fill(txtUnitId.Text, 3)
 
             ' These prefixes and this line format must match what ReadConfigFile looks for.
             sr.WriteLine("TCP/IP;" + gstrHostAddress)
             sr.WriteLine("Port;" + txtPort.Text)
             sr.WriteLine("Timeout;" + gstrTimeout)
-            sr.WriteLine("UnitID;" + gstrUnitID)
+            sr.WriteLine("UnitID;" + txtUnitId.Text)
 
             sr.Close()
             WriteConfigFile = True
