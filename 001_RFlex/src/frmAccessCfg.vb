@@ -58,14 +58,14 @@ Public Class frmAccessCfg
 #Region "Private Methods"
 
     ''' <summary>
-    ''' The password check ignores case. The form closes after either outcome, so a wrong entry ends
-    ''' the attempt.
+    ''' The password check against the ConfigPassword setting (RFlex.exe.config) ignores case. The
+    ''' form closes after either outcome, so a wrong entry ends the attempt.
     ''' </summary>
     Private Sub ProcessPassword()
 
         Dim ofrm As frmConfig
 
-        If txtPassword.Text.ToLower = "rfctrl" Then
+        If String.Compare(txtPassword.Text, System.Configuration.ConfigurationManager.AppSettings("ConfigPassword"), True) = 0 Then
             ofrm = New frmConfig
             ofrm.ShowDialog()
             ofrm.Dispose()
