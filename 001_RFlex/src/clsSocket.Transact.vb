@@ -10,7 +10,7 @@ Imports System.Text
 ''' State handed to BeginReceive. It carries the socket, the receive buffer and the text received so
 ''' far. It also holds the owning clsSocket, so the shared callback can store the reply on it.
 ''' </summary>
-Public Class clsSocketNotifier
+Public Class clsSocketState
     Public oSocket As Socket = Nothing
     Public Const nBufferSize As Integer = 1024
     Public cBuffer(nBufferSize) As Byte
@@ -49,12 +49,12 @@ Partial Public Class clsSocket
             moSocket.Close()
         Catch oException As NullReferenceException
             moSocket = Nothing
-            Return 9
+            Return enOpStatus.enOperationFailed
         Catch oException As SocketException
             moSocket.Close()
         End Try
 
-        Return 0
+        Return enOpStatus.enOperationSuccess
 
     End Function
 
@@ -68,19 +68,19 @@ Partial Public Class clsSocket
         If ValidateIP(strAddress) = True Then
             gstrHostAddress = strAddress
         Else
-            Return 1
+            Return enOpStatus.enInvalidIPAddress
         End If
 
         'Test Host port
         If (nPort > 0 And nPort < 15000) Then
             gnHostPort = nPort
         Else
-            Return 6
+            Return enOpStatus.enInvalidPort
         End If
 
         mnSeqNo = 0
 
-        Return 0
+        Return enOpStatus.enOperationSuccess
 
     End Function
 
@@ -92,7 +92,7 @@ Partial Public Class clsSocket
 
         Dim oIPAddress As IPAddress
         Dim oIPEndPoint As IPEndPoint
-        Dim oStub As New clsSocketNotifier
+        Dim oState As New clsSocketState
 
         Try
 
@@ -107,14 +107,14 @@ Partial Public Class clsSocket
 
             'Try to connect and send
             moSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-            moSocket.BeginConnect(CType(oIPEndPoint, EndPoint), New AsyncCallback(AddressOf ConnectCallback), moSocket)
+            moSocket.BeginConnect(oIPEndPoint, New AsyncCallback(AddressOf ConnectCallback), moSocket)
             ' Both callback paths set ConnectDone, so this wait also returns on failure. Connected
             ' tells which case occurred.
             ConnectDone.WaitOne()
 
             'Confirm that a socket connection was made to the host
             If moSocket.Connected = False Then
-                Return 2
+                Return enOpStatus.enFailedToConnect
             End If
 
             'Send transaction data to the host
@@ -124,11 +124,11 @@ Partial Public Class clsSocket
             SendDone.WaitOne()
 
             'Receive transaction response from Host
-            oStub.oSocket = moSocket
-            oStub.oCaller = Me
+            oState.oSocket = moSocket
+            oState.oCaller = Me
 
             'Read data from client socket
-            moSocket.BeginReceive(oStub.cBuffer, 0, clsSocketNotifier.nBufferSize, SocketFlags.None, New AsyncCallback(AddressOf ReceiveCallback), oStub)
+            moSocket.BeginReceive(oState.cBuffer, 0, clsSocketState.nBufferSize, SocketFlags.None, New AsyncCallback(AddressOf ReceiveCallback), oState)
             ReceiveDone.WaitOne()
 
             If mstrDataFromHost <> "" Then
@@ -136,13 +136,13 @@ Partial Public Class clsSocket
                 ' The reply begins with the host's sequence digit, which is sent back in the next
                 ' frame. A non-digit makes CInt throw, and Transact returns 7.
                 mnSeqNo = CInt(Mid(strDataOut, 1, 1))
-                Return 0
+                Return enOpStatus.enOperationSuccess
             Else
-                Return 9
+                Return enOpStatus.enOperationFailed
             End If
 
         Catch oException As Exception
-            Return 7
+            Return enOpStatus.enSocketFailure
         End Try
 
     End Function
@@ -214,12 +214,11 @@ Partial Public Class clsSocket
 
         Try
 
-            Dim nBytesSent As Integer
             Dim oSocket As Socket
             oSocket = CType(aResult.AsyncState, Socket)
 
             ' Complete sending the data to the host.
-            nBytesSent = oSocket.EndSend(aResult)
+            oSocket.EndSend(aResult)
             SendDone.Set()
 
         Catch oException As Exception
@@ -239,24 +238,24 @@ Partial Public Class clsSocket
     Private Shared Sub ReceiveCallback(ByVal aResult As IAsyncResult)
 
         Dim oSocket As Socket
-        Dim oStub As clsSocketNotifier = Nothing
+        Dim oState As clsSocketState = Nothing
         Dim strStartFrame, strResponse As String
         Dim nLenPos, nLength As Integer
 
         Try
 
             'Read data from client socket
-            oStub = CType(aResult.AsyncState, clsSocketNotifier)
-            oSocket = oStub.oSocket
+            oState = CType(aResult.AsyncState, clsSocketState)
+            oSocket = oState.oSocket
             Dim nRecv As Integer = oSocket.EndReceive(aResult)
 
             If nRecv > 0 Then
 
                 ' Save byte array and Count to string builder object
-                oStub.oStrBuilder.Append(System.Text.ASCIIEncoding.ASCII.GetString(oStub.cBuffer, 0, nRecv))
+                oState.oStrBuilder.Append(System.Text.ASCIIEncoding.ASCII.GetString(oState.cBuffer, 0, nRecv))
 
                 ' Checks where data starts
-                strResponse = oStub.oStrBuilder.ToString
+                strResponse = oState.oStrBuilder.ToString
 
                 'Get start of frame position
                 nLenPos = InStr(strResponse, Chr(2))
@@ -268,26 +267,26 @@ Partial Public Class clsSocket
                 nLength = CInt(strStartFrame)
 
                 ' Get frame
-                strStartFrame = Mid(oStub.oStrBuilder.ToString, nLenPos + 1, nLength + 5)
+                strStartFrame = Mid(oState.oStrBuilder.ToString, nLenPos + 1, nLength + 5)
 
                 ' Pass string to caller class
-                oStub.oCaller.mstrDataFromHost = strStartFrame
+                oState.oCaller.mstrDataFromHost = strStartFrame
 
                 ' Removes all data from string object
-                oStub.oStrBuilder.Remove(0, oStub.oStrBuilder.Length)
+                oState.oStrBuilder.Remove(0, oState.oStrBuilder.Length)
 
                 'Release semaphore
                 ReceiveDone.Set()
 
             Else
                 ' The host closed the connection without a reply.
-                oStub.oCaller.mstrDataFromHost = ""
+                oState.oCaller.mstrDataFromHost = ""
                 ReceiveDone.Set()
             End If
 
         Catch oException As Exception
 
-            oStub.oCaller.mstrDataFromHost = ""
+            oState.oCaller.mstrDataFromHost = ""
             MsgBox("Failed to receive data from host: " & oException.Message)
             ReceiveDone.Set()
 
