@@ -13,14 +13,14 @@ Public Class clsKeyHandler
 
     Private m_oFormMain As frmMain
     Delegate Function RFlexKeyHandler(ByVal nKeyCode As Integer, ByVal oForm As frmMain) As Boolean
-    Private m_oTextKeyPress As RFlexKeyHandler
     Private m_oListKeyPress As RFlexKeyHandler
+    Private m_oTextKeyPress As RFlexKeyHandler
     Private m_oDefaultKeyPress As RFlexKeyHandler
 
     Public Sub New(ByVal oForm As frmMain)
         m_oFormMain = oForm
-        m_oTextKeyPress = AddressOf clsRFlexMenuBox.HandleKeyPress
-        m_oListKeyPress = AddressOf clsRFlexTextBox.HandleKeyPress
+        m_oListKeyPress = AddressOf clsRFlexMenuBox.HandleKeyPress
+        m_oTextKeyPress = AddressOf clsRFlexTextBox.HandleKeyPress
         m_oDefaultKeyPress = AddressOf frmMain.HandleKeyPress
 
     End Sub
@@ -32,28 +32,27 @@ Public Class clsKeyHandler
     Private Function PreFilterMessage(ByRef m As Microsoft.WindowsCE.Forms.Message) As Boolean Implements OpenNETCF.Windows.Forms.IMessageFilter.PreFilterMessage
         Dim bFilter As Boolean
         Dim nKeyCode As Integer = m.WParam.ToInt32()
-        Dim nMsg As Integer = m.Msg
-        Select Case nMsg
+        Select Case m.Msg
             ' Only key-down and system-key-down are handled, so key-up messages pass through
             ' untouched.
-            Case 256, 260
+            Case WM_KEYDOWN, WM_SYSKEYDOWN
                 ' Right arrow and Home are remapped to device keys before any handler sees them.
-                If nKeyCode = 39 Then
-                    nKeyCode = CInt(GetCEKey(192))
+                If nKeyCode = HK_RTARROW Then
+                    nKeyCode = GetCEKey(HK_F6)
                 End If
-                If nKeyCode = 36 Then
-                    nKeyCode = CInt(GetCEKey(193))
+                If nKeyCode = Keys.Home Then
+                    nKeyCode = GetCEKey(HK_F7)
                 End If
 
                 ' The order is menu box, then text box, then the form.
-                bFilter = m_oTextKeyPress.Invoke(nKeyCode, m_oFormMain)
+                bFilter = m_oListKeyPress.Invoke(nKeyCode, m_oFormMain)
                 If bFilter = False Then
-                    bFilter = m_oListKeyPress.Invoke(nKeyCode, m_oFormMain)
+                    bFilter = m_oTextKeyPress.Invoke(nKeyCode, m_oFormMain)
                     If bFilter = False Then
                         bFilter = m_oDefaultKeyPress.Invoke(nKeyCode, m_oFormMain)
                     End If
                 End If
-            Case 786
+            Case WM_HOTKEY
                 MsgBox("Hot Key")
             Case Else
                 bFilter = False

@@ -19,12 +19,12 @@ Module modGlobals
     Sub CreateHotKey(ByVal nKeyCode As Integer)
         ' The code is mapped by GetCEKey before it is stored, so HK_F1 (187) marks slot 112.
         ' IsHotKey must then be asked with the mapped code.
-        gbAHotKey(CType(GetCEKey(nKeyCode), Integer)) = True
+        gbAHotKey(GetCEKey(nKeyCode)) = True
     End Sub
     Sub ClearHotKeys()
         Dim i As Integer
         ' Runs to 256 inclusive because the array has 257 slots and HK_SCAN uses slot 256.
-        For i = 0 To 256
+        For i = 0 To MAX_HOT_KEY
             gbAHotKey(i) = False
         Next
     End Sub
@@ -35,43 +35,35 @@ Module modGlobals
         Return gbAHotKey(nKeyCode)
 
     End Function
-    Private gbAHotKey(256) As Boolean
-    Function GetCEKey(ByVal nKeyCode As Integer) As Object
+    Private gbAHotKey(MAX_HOT_KEY) As Boolean
+    Function GetCEKey(ByVal nKeyCode As Integer) As Integer
 
         ' Only HK_F1 to HK_F12 (187 to 198) are shifted down by 75, so 190 becomes 115. All other
         ' codes pass through unchanged.
         If nKeyCode > 186 And nKeyCode < 199 Then
             nKeyCode = nKeyCode - 75
         End If
-        Dim v As Object
-        v = nKeyCode
 
-        Return v
+        Return nKeyCode
 
     End Function
-    Function GetDOSKey(ByVal nKeyCode As Integer) As Object
+    Function GetDOSKey(ByVal nKeyCode As Integer) As Integer
         ' 256 (HK_SCAN) is returned before the range test, which would otherwise turn it into 331.
-        If nKeyCode = 256 Then
-            Dim v As Object
-            v = nKeyCode
-            Return v
+        If nKeyCode = HK_SCAN Then
+            Return nKeyCode
         End If
         If nKeyCode > 111 And nKeyCode < 274 Then
             nKeyCode = nKeyCode + 75
         End If
-        Dim v1 As Object
-        v1 = nKeyCode
-        Return v1
+        Return nKeyCode
     End Function
     Function ValidateIP(ByVal szDataIn As String) As Boolean
 
         Dim stAReply() As String
-        Dim szData As String
         Dim bValid As Boolean
 
         If Len(szDataIn) >= 7 Then
-            szData = szDataIn
-            stAReply = Split(szData, ".")
+            stAReply = Split(szDataIn, ".")
 
             If IsArray(stAReply) Then
 
