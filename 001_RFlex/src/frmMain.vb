@@ -16,7 +16,7 @@ Public Class frmMain
     Private m_oLogon As frmLogon
     Private m_strUnitId As String
     Private m_strAppNo As String
-    Private m_lblLineArray(25) As Label
+    Private m_lblLineArray(RFLEX_MAX_LINES) As Label
     Public WithEvents m_txtInput As clsRFlexTextBox
     Public WithEvents m_lstMenuBox As clsRFlexMenuBox
     Private m_oPolTimer As System.Windows.Forms.Timer
@@ -26,8 +26,7 @@ Public Class frmMain
         MyBase.New()
 
         Dim nCnt As Integer
-        Dim nLineHeight As Integer
-        Dim nCharWidth As Integer
+        Dim nFontSize As Integer
         Dim nStyle As FontStyle
         m_oLogon = oLogon
         'This call is required by the Windows Form Designer.
@@ -42,25 +41,25 @@ Public Class frmMain
             gnLineWidth = 780
             gnCharWidth = 12
             nStyle = FontStyle.Bold
-            nLineHeight = 18
+            nFontSize = 18
         Else
             gnLineHeight = 36
             gnLineWidth = 780
             gnCharWidth = 15
             nStyle = FontStyle.Bold
-            nLineHeight = 22
+            nFontSize = 22
         End If
 
-        For nCnt = 0 To 25
+        For nCnt = 0 To RFLEX_MAX_LINES
             m_lblLineArray(nCnt) = New Label
 
             m_lblLineArray(nCnt).Height = gnLineHeight
             ' Row n sits at (n+1)*height+2. With 30-pixel rows, label 0 is at 32 and label 1 at
             ' 62.
-            m_lblLineArray(nCnt).Top = ((nCnt + 1) * m_lblLineArray(nCnt).Height) + 2
+            m_lblLineArray(nCnt).Top = ((nCnt + 1) * m_lblLineArray(nCnt).Height) + WHT_SPC_AT_BRDR
 
             m_lblLineArray(nCnt).Width = gnLineWidth
-            m_lblLineArray(nCnt).Font = New Font(FontFamily.GenericMonospace, nLineHeight, nStyle)
+            m_lblLineArray(nCnt).Font = New Font(FontFamily.GenericMonospace, nFontSize, nStyle)
 
             ' Labels start hidden. BuildText shows only the lines a screen uses.
             m_lblLineArray(nCnt).Visible = False
@@ -70,7 +69,7 @@ Public Class frmMain
 
         m_txtInput = New clsRFlexTextBox(Me)
 
-        m_txtInput.Font = New Font(FontFamily.GenericMonospace, nLineHeight, nStyle)
+        m_txtInput.Font = New Font(FontFamily.GenericMonospace, nFontSize, nStyle)
         m_txtInput.Visible = False
         m_txtInput.Text = ""
 
@@ -79,7 +78,7 @@ Public Class frmMain
         m_lstMenuBox = New clsRFlexMenuBox(Me)
 
         m_lstMenuBox.Visible = False
-        m_lstMenuBox.Font = New Font(FontFamily.GenericMonospace, nLineHeight, nStyle)
+        m_lstMenuBox.Font = New Font(FontFamily.GenericMonospace, nFontSize, nStyle)
 
         Me.Controls.Add(m_lstMenuBox)
 
@@ -124,7 +123,6 @@ Public Class frmMain
     ''' parsed as the first screen. A failed transaction logs off and returns its status.
     ''' </summary>
     Public Function BeginAutoRF() As Integer
-        Dim nRet As Integer
         Dim dtTime As DateTime
         Dim nTransactRet As Integer
         Dim strRequest As String
@@ -190,13 +188,7 @@ Public Class frmMain
 
         Cursor.Current = Cursors.Default
 
-        nRet = ParseResponse(strResponse)
-
-        If nRet <> enOpStatus.enOperationSuccess Then
-            Return nRet
-        End If
-
-        Return nRet
+        Return ParseResponse(strResponse)
 
     End Function
 
@@ -206,7 +198,6 @@ Public Class frmMain
     ''' recursively.
     ''' </summary>
     Private Function ParseResponse(ByVal strRFlexPacket As String) As Integer
-        Dim nRet As Integer
         Dim nTransactRet As Integer
         Dim nCmdCnt As Integer
         Dim strResp As String
@@ -215,7 +206,7 @@ Public Class frmMain
         Dim strEventType As String
         Dim strEventSubType As String
         Dim strData As String
-        Dim strACmds(32) As String
+        Dim strACmds(MAX_CMD_ARRAY_SIZE) As String
 
         strResp = ""
 
@@ -229,14 +220,12 @@ Public Class frmMain
             Case "A0"
                 MsgBox("A0 EventType not currently handled!", MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, System.Reflection.Assembly.GetExecutingAssembly().GetName.Name)
 
-                nRet = enOpStatus.enErrLogOff
-                Return nRet
+                Return enOpStatus.enErrLogOff
 
             Case "AC"
                 MsgBox("AC EventType not currently handled!", MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, System.Reflection.Assembly.GetExecutingAssembly().GetName.Name)
 
-                nRet = enOpStatus.enErrLogOff
-                Return nRet
+                Return enOpStatus.enErrLogOff
 
             Case "AD"
                 Select Case strEventSubType
@@ -273,8 +262,7 @@ Public Class frmMain
             Case "AE"
                 MsgBox("An Error has occurred!", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "RFlex Message")
 
-                nRet = enOpStatus.enErrLogOff
-                Return nRet
+                Return enOpStatus.enErrLogOff
 
             Case "X0"
                 Select Case strEventSubType
@@ -284,23 +272,18 @@ Public Class frmMain
                     Case "66"
                         MsgBox("An Error has occurred. RFlex has signaled a required logoff (X066)!", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "RFlex Message")
 
-                        nRet = enOpStatus.enErrLogOff
-                        Return nRet
+                        Return enOpStatus.enErrLogOff
 
                 End Select
 
             ' LD logs off without a message.
             Case "LD"
-                nRet = enOpStatus.enErrLogOff
-
-
-                Return nRet
+                Return enOpStatus.enErrLogOff
 
             Case Else
                 MsgBox("Unrecognized EventType", MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "RFlex Message")
 
-                nRet = enOpStatus.enErrLogOff
-                Return nRet
+                Return enOpStatus.enErrLogOff
 
         End Select
 
@@ -312,15 +295,10 @@ Public Class frmMain
             nTransactRet = m_oSocket.Transact(strRequest, strResponse)
 
             If nTransactRet <> enOpStatus.enOperationSuccess Then
-                nRet = nTransactRet
-                Return nRet
+                Return nTransactRet
             End If
 
-            nRet = ParseResponse(strResponse)
-
-            If nRet <> enOpStatus.enOperationSuccess Then
-                Return nRet
-            End If
+            Return ParseResponse(strResponse)
 
 
         End If
@@ -342,11 +320,11 @@ Public Class frmMain
         Dim nNxtPos As Integer
 
         ' Clears all 33 slots, so unused entries read as empty.
-        For nIndex = 0 To 32
+        For nIndex = 0 To MAX_CMD_ARRAY_SIZE
             strACmds(nIndex) = ""
         Next
 
-        nCurPos = InStr(1, strData, "~")
+        nCurPos = InStr(1, strData, RFLEX_DELIM)
 
         While nCurPos > 0
 
@@ -354,7 +332,7 @@ Public Class frmMain
 
             nNxtPos = nCurPos
 
-            nCurPos = InStr(nNxtPos + 1, strData, "~")
+            nCurPos = InStr(nNxtPos + 1, strData, RFLEX_DELIM)
 
             nCmdCnt = nCmdCnt + 1
 
@@ -390,10 +368,8 @@ Public Class frmMain
     Public Function BuildScreen(ByVal strACmds() As String, ByVal nCnt As Integer) As Integer
         Dim [Type] As Char
         Dim nIndex As Integer
-        Dim nZone As Integer
+        Dim nSeconds As Integer
         Dim strInit As String
-        Dim strLine As String
-        Dim nAlighnment As Integer
 
         ClearDisplay()
 
@@ -410,12 +386,6 @@ Public Class frmMain
 
                     Select Case strInit
                         Case "HKS", "HKH"
-                            If strInit = "HKS" Then
-
-                            Else
-
-                            End If
-
                             ' The hot key code is positions 6-8 of the command.
                             CreateHotKey(Mid(strACmds(nIndex), 6, 3))
 
@@ -450,8 +420,8 @@ Public Class frmMain
 
                 Case "S"c
                     ' Positions 2-4 give the seconds before the splash timer sends SN21.
-                    nZone = CInt(Mid(strACmds(nIndex), 2, 3))
-                    DoSplashScreen(nZone)
+                    nSeconds = CInt(Mid(strACmds(nIndex), 2, 3))
+                    DoSplashScreen(nSeconds)
 
                 Case "T"c
                     BuildText(strACmds(nIndex))
@@ -509,11 +479,9 @@ Public Class frmMain
     ''' 30-pixel rows, first 03 and last 05 give a height of 90 and a top of 122.
     ''' </summary>
     Private Sub BuildMenu(ByVal strMenuCmd As String)
-        Dim buttonArray(255) As Button
         Dim nFirstLine As Integer
         Dim nLastLine As Integer
         Dim nCurPos As Integer
-        Dim nLineCount As Integer
         Dim strLine As String
         Dim nLineOffset As Integer
 
@@ -530,7 +498,7 @@ Public Class frmMain
 
         m_lstMenuBox.Height = gnLineHeight * (nLastLine - nFirstLine + 1)
 
-        m_lstMenuBox.Top = (nFirstLine * gnLineHeight) + 2
+        m_lstMenuBox.Top = (nFirstLine * gnLineHeight) + WHT_SPC_AT_BRDR
 
 
         ' Shrinks the box to end one row above the form's bottom edge.
@@ -545,7 +513,7 @@ Public Class frmMain
         ' Make it appear
         m_lstMenuBox.Visible = True
 
-        nCurPos = InStr(1, strMenuCmd, ";")
+        nCurPos = InStr(1, strMenuCmd, RFLEX_MENU_DELIM)
 
         nLineOffset = 8
 
@@ -557,7 +525,7 @@ Public Class frmMain
 
             nLineOffset = nCurPos
 
-            nCurPos = InStr(nLineOffset + 1, strMenuCmd, ";")
+            nCurPos = InStr(nLineOffset + 1, strMenuCmd, RFLEX_MENU_DELIM)
 
             m_lstMenuBox.Items.Add(strLine)
 
@@ -614,10 +582,7 @@ Public Class frmMain
     ''' One-shot: each POL command gives a single SN21 poll.
     ''' </summary>
     Private Sub OnPolTimer(ByVal sender As Object, ByVal e As EventArgs)
-        Dim nRet As Integer
-        Dim nTransactRet As Integer
         Dim strRequest As String
-        Dim strResponse As String
 
         m_oPolTimer.Enabled = False
 
@@ -635,10 +600,7 @@ Public Class frmMain
     End Sub
 
     Private Sub OnSplashTimer(ByVal sender As Object, ByVal e As EventArgs)
-        Dim nRet As Integer
-        Dim nTransactRet As Integer
         Dim strRequest As String
-        Dim strResponse As String
 
         ' One-shot, like the poll timer.
         m_oSplashTimer.Enabled = False
@@ -653,9 +615,7 @@ Public Class frmMain
     ''' Hides this form and brings the logon form forward. The input and menu are deactivated and
     ''' the wait cursor is reset.
     ''' </summary>
-    Private Function LogOff() As Integer
-        Dim nRet As Integer
-
+    Private Sub LogOff()
 
         Cursor.Current = Cursors.Default
 
@@ -664,7 +624,7 @@ Public Class frmMain
 
         Me.Hide()
         m_oLogon.BringToFront()
-    End Function
+    End Sub
 
     Private Sub DisplayError(ByVal nError As enOpStatus)
         MsgBox("Host communication failed: " & nError.ToString(), MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "RFlex Message")
@@ -677,7 +637,7 @@ Public Class frmMain
         m_txtInput.IsActive = False
         m_lstMenuBox.IsActive = False
 
-        For nIndex = 0 To 26 - 1
+        For nIndex = 0 To RFLEX_MAX_LINES
 
 
             ' Make it DIS-APPEAR
@@ -744,7 +704,7 @@ Public Class frmMain
         m_oPolTimer.Enabled = False
 
 
-        If nKeyCode = 13 Then
+        If nKeyCode = HK_ENTER Then
             strUserInput = gstrUnitID & m_strAppNo & "SN21"
 
         Else
@@ -768,26 +728,18 @@ Public Class frmMain
 
 
         Dim strUserInput As String
-        Dim strData(4) As String
 
         m_oPolTimer.Enabled = False
 
 
-        If nKeyCode = 13 Then
+        If nKeyCode = HK_ENTER Then
             strUserInput = gstrUnitID & m_strAppNo & "SN21" & RTrim(m_txtInput.Text)
 
-        ElseIf nKeyCode = &H100 Then
+        ElseIf nKeyCode = HK_SCAN Then
             strUserInput = gstrUnitID & m_strAppNo & "SS21" & RTrim(m_txtInput.Text)
 
         Else
-
-            strData(0) = gstrUnitID
-            strData(1) = m_strAppNo
-            strData(2) = "SE21"
-            strData(3) = Zero_Fill(nKeyCode, 3)
-            strData(4) = RTrim(m_txtInput.Text)
-
-            strUserInput = strData(0) & strData(1) & strData(2) & strData(3) & strData(4)
+            strUserInput = gstrUnitID & m_strAppNo & "SE21" & Zero_Fill(nKeyCode, 3) & RTrim(m_txtInput.Text)
 
         End If
 
@@ -808,7 +760,7 @@ Public Class frmMain
 
         m_oPolTimer.Enabled = False
 
-        If nKeyCode = 13 Then
+        If nKeyCode = HK_ENTER Then
             strUserInput = gstrUnitID & m_strAppNo & "SA21" & Zero_Fill(m_lstMenuBox.SelectedIndex + 1, 2) & m_lstMenuBox.SelectedItem
 
         Else
@@ -849,7 +801,7 @@ Public Class frmMain
         m_lstMenuBox.Dispose()
         m_lstMenuBox = Nothing
 
-        For nIndex = 0 To 26 - 1
+        For nIndex = 0 To RFLEX_MAX_LINES
             m_lblLineArray(nIndex).Dispose()
             m_lblLineArray(nIndex) = Nothing
         Next
