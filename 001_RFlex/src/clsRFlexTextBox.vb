@@ -92,28 +92,21 @@ Public Class clsRFlexTextBox
 
     Public Function ProcessKeyPress(ByVal nKeyCode As Integer) As Boolean
         Dim bResult As Boolean
-        Dim str1 As String
 
-        If nKeyCode = 13 Or nKeyCode = 256 Then
-            str1 = Me.Text
-            If Len(str1) < m_nTextBoxMinLen Then
+        If nKeyCode = HK_ENTER Or nKeyCode = HK_SCAN Then
+            If Len(Me.Text) < m_nTextBoxMinLen Then
                 'AUDIO
-                Dim oAudio As New clsAudio
-                oAudio.Play("\Windows\decode.wav")
+                clsAudio.Play("\Windows\decode.wav")
                 Return True
             End If
         End If
 
-        If nKeyCode = 13 Or IsHotKey(nKeyCode) Or nKeyCode = 256 Then 'crlf \ HotKey
+        If nKeyCode = HK_ENTER Or IsHotKey(nKeyCode) Or nKeyCode = HK_SCAN Then 'crlf \ HotKey
             Select Case m_nTextBoxDataType
                 Case 3, 4 ' Alpha
-                    str1 = Me.Text
-                    str1 = str1.ToUpper
-                    Me.Text = str1
+                    Me.Text = Me.Text.ToUpper
                 Case 6 'Lower Alpha
-                    str1 = Me.Text
-                    str1 = str1.ToLower
-                    Me.Text = str1
+                    Me.Text = Me.Text.ToLower
 
             End Select
             RaiseEvent HotKey(GetDOSKey(nKeyCode))
@@ -139,7 +132,7 @@ Public Class clsRFlexTextBox
         End If
     End Function
     Public Sub BuildPrompt(ByVal strPromptCmd As String)
-        Dim nEProm, nSPos, nMLen As Integer
+        Dim nEProm, nSPos, nScanFlag As Integer
         Dim l, Max, Min As Integer
 
 
@@ -373,16 +366,16 @@ Public Class clsRFlexTextBox
             Me.PasswordChar = ChrW(0)
         End If
 
-        Me.Top = gnLineHeight * (nEProm - 1) + 2
+        Me.Top = gnLineHeight * (nEProm - 1) + WHT_SPC_AT_BRDR
 
         Me.Height = gnLineHeight
 
         Me.MaxLength = CInt(Mid(strPromptCmd, 10, 2))
         m_nTextBoxMinLen = Mid(strPromptCmd, 8, 2)
-        nMLen = CInt(Mid(strPromptCmd, 7, 1))
+        nScanFlag = CInt(Mid(strPromptCmd, 7, 1))
 
 
-        If nMLen Then
+        If nScanFlag Then
             SetScanLength(m_nTextBoxMinLen, CInt(Mid(strPromptCmd, 12, 2)))
             IsScannerActive = True
         Else
@@ -400,11 +393,10 @@ Public Class clsRFlexTextBox
     Private Function KeyFilter(ByVal nKeyCode As Integer) As Boolean
         ' Filters key presses on the TextBox
         Dim bKeyNullOut As Boolean
-        Dim oAudio As New clsAudio
         Dim strProm As String
         ' check char and see if it is allowed
         Select Case nKeyCode
-            Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, 8, 32, 16, 17, Keys.F14, Keys.F15, 134
+            Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, HK_BKSP, HK_SPACE, HK_SHIFT, HK_CTRL, Keys.F14, Keys.F15, HK_SYMBOL_ENTER
                 bKeyNullOut = True
             Case Else
                 strProm = CStr(m_nTextBoxDataType)
@@ -412,7 +404,7 @@ Public Class clsRFlexTextBox
                     Case "0"  'numeric
                         If nKeyCode < 48 Or nKeyCode > 57 Then
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         Else
                             bKeyNullOut = True
@@ -422,13 +414,13 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = True
                         Else
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         End If
                     Case "2" 'letters
                         If Not (nKeyCode > 64 And nKeyCode < 91 Or nKeyCode > 96 And nKeyCode < 123 Or nKeyCode = 32) Then
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         Else
                             bKeyNullOut = True
@@ -438,7 +430,7 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = True
                         Else
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         End If
                     Case "4" 'nopunct
@@ -446,7 +438,7 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = True
                         Else
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         End If
                     Case "5"  'default
@@ -456,7 +448,7 @@ Public Class clsRFlexTextBox
                     Case "7"  'numpunct
                         If nKeyCode <= 41 Or nKeyCode >= 58 Then
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         Else
                             bKeyNullOut = True
@@ -466,7 +458,7 @@ Public Class clsRFlexTextBox
                             bKeyNullOut = True
                         Else
                             'AUDIO
-                            oAudio.Play("\Windows\decode.wav")
+                            clsAudio.Play("\Windows\decode.wav")
                             bKeyNullOut = False
                         End If
                 End Select
