@@ -27,7 +27,7 @@ Public Class frmAccessCfg
         txtPassword.Focus()
 
         lblTitle.Text = gstrRFLEX_VER
-        lblCopyright.Text = "Copyright (C) Zalrotra 2004-2007"
+        lblCopyright.Text = gstrRFLEX_COPYRIGHT
 
     End Sub
 

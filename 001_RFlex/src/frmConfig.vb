@@ -34,10 +34,10 @@ Public Class frmConfig
         Dim lRes As Boolean
         ' The user copy in \File Store is tried first, then the default copy; saving only writes
         ' \File Store, so saved settings take precedence on the next load.
-        lRes = ReadConfigFile("\File Store\RFlex\RFlexConfig.txt")
+        lRes = ReadConfigFile(RFLEX_CONFIG_FILE)
         If lRes = False Then
             MsgBox("Retrieving Default Configuration File: \Program Files\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
-            lRes = ReadConfigFile("\Program Files\RFlex\RFlexConfig.txt")
+            lRes = ReadConfigFile(RFLEX_DEFAULT_CONFIG_FILE)
             If lRes = False Then
                 ' Neither file could be read, so the form closes with no settings.
                 Me.Dispose(True)
@@ -108,7 +108,7 @@ Public Class frmConfig
         Try
             ' The port is converted before the file is opened for overwrite, so a bad one leaves it as it was.
             gnHostPort = CInt(txtPort.Text)
-            sr = New StreamWriter("\File Store\RFlex\RFlexConfig.txt", False)
+            sr = New StreamWriter(RFLEX_CONFIG_FILE, False)
         Catch e As DirectoryNotFoundException
             MsgBox("Directory does not exist for \File Store\RFlex\RFlexConfig.txt", MsgBoxStyle.Information, "RFlex Config")
             WriteConfigFile = False

@@ -39,7 +39,7 @@ Public Class frmLicense
 
         'File form
         Me.lblTitle.Text = gstrRFLEX_VER
-        Me.lblCopyright.Text = "Copyright (C) Zalrotra 2004-2007"
+        Me.lblCopyright.Text = gstrRFLEX_COPYRIGHT
 
     End Sub
 

@@ -61,7 +61,7 @@ Public Class frmLogon
 
         gstrRFLEX_VER = gstrRFLEX_VER + System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString
         lblTitle.Text = gstrRFLEX_VER
-        lblCopyright.Text = "Copyright (C) Zalrotra 2004-2007"
+        lblCopyright.Text = gstrRFLEX_COPYRIGHT
 
         If Not m_oLicense.ValidateLicense("") Then
             lblLicense.Text = "License #: Not Licensed"
@@ -105,13 +105,12 @@ Public Class frmLogon
         Dim oCfg As frmConfig
 
         oCfg = New frmConfig
-        bSuccess = oCfg.ReadConfigFile("\File Store\RFlex\RFlexConfig.txt")
+        bSuccess = oCfg.ReadConfigFile(RFLEX_CONFIG_FILE)
         oCfg.Dispose()
         oCfg = Nothing
 
         ' If the config file can't be read, logon does nothing and this screen stays up.
-        If Not bSuccess Then
-        Else
+        If bSuccess Then
             ' The first logon starts a message loop on the main form. The flag is cleared before
             ' that call, so any later logon goes through BeginAutoRF and Show instead.
             If m_bInitial Then
@@ -131,11 +130,9 @@ Public Class frmLogon
     End Sub
 
     Private Sub frmLogon_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim bSuccess As Boolean = False
-
         Try
             ' If the file is missing or unreadable, the designer's built-in logo stays.
-            pctLogo.Image = New System.Drawing.Bitmap("\Program Files\RFlex\logo.bmp")
+            pctLogo.Image = New System.Drawing.Bitmap(RFLEX_LOGO_FILE)
         Catch
         End Try
 
