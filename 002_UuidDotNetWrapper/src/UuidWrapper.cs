@@ -109,10 +109,7 @@ namespace UuidDotNetWrapper
             // string, yields "ERROR-DLL".
             if (tempStore.Length == 11)
             {
-                string location = "";
-                location += "0";
-                location += tempStore;
-                return location;
+                return "0" + tempStore;
             }
             else
             {
