@@ -4,7 +4,7 @@ Imports System
 Imports System.IO
 
 ''' <summary>
-''' Holds at most one config reader and one log writer at a time; the Opned flags record which one
+''' Holds at most one config reader and one log writer at a time; the Opened flags record which one
 ''' is open.
 ''' </summary>
 Public Class clsFile
@@ -15,13 +15,13 @@ Public Class clsFile
     Private m_nLogHandle As Integer
     Private m_strCfgFileName As String
     Private m_nCfgHandle As Integer
-    Private m_bCfgOpned As Boolean
-    Private m_bLogOpned As Boolean
+    Private m_bCfgOpened As Boolean
+    Private m_bLogOpened As Boolean
 
     Public Sub New()
 
-        m_bCfgOpned = False
-        m_bLogOpned = False
+        m_bCfgOpened = False
+        m_bLogOpened = False
 
     End Sub
 
@@ -36,7 +36,7 @@ Public Class clsFile
 
         m_strCfgFileName = strFileName
 
-        If m_bCfgOpned Then
+        If m_bCfgOpened Then
             CloseCfgFile()
         End If
 
@@ -49,7 +49,7 @@ Public Class clsFile
 
         _streamConfig = New StreamReader(m_strCfgFileName)
 
-        m_bCfgOpned = True
+        m_bCfgOpened = True
 
         Return nRet
 
@@ -66,7 +66,7 @@ Public Class clsFile
 
         m_strLogFileName = strFileName
 
-        If m_bLogOpned Then
+        If m_bLogOpened Then
             CloseLogFile()
         End If
 
@@ -79,7 +79,7 @@ Public Class clsFile
 
         _streamLog = New StreamWriter(m_strLogFileName, True)
 
-        m_bLogOpned = True
+        m_bLogOpened = True
 
         Return nRet
 
@@ -89,14 +89,14 @@ Public Class clsFile
 
         _streamLog.Close()
 
-        m_bLogOpned = False
+        m_bLogOpened = False
 
     End Sub
 
     Public Sub CloseCfgFile()
         _streamConfig.Close()
 
-        m_bCfgOpned = False
+        m_bCfgOpened = False
 
     End Sub
 
@@ -106,7 +106,7 @@ Public Class clsFile
     Public Sub WriteToLogFile(ByVal strText As String)
         Dim strTime As String
 
-        If Not m_bLogOpned Then
+        If Not m_bLogOpened Then
             Return
         End If
 
@@ -124,7 +124,7 @@ Public Class clsFile
     Public Function ReadLineCfgFile() As String
         Dim strText As String
 
-        If m_bCfgOpned Then
+        If m_bCfgOpened Then
             strText = _streamConfig.ReadLine
 
         End If
@@ -138,7 +138,7 @@ Public Class clsFile
     Public ReadOnly Property CfgEndOfStream() As Boolean
         Get
 
-            If m_bCfgOpned Then
+            If m_bCfgOpened Then
                 Return _streamConfig.EndOfStream
             End If
 
