@@ -9,8 +9,6 @@ Public Class frmAccessCfg
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        Dim ptTemp As Point
-
         ' On screens 240 pixels tall or less, the instructions panel moves up from its designer
         ' position at y=216 to y=48.
         If g_nScrnResY <= 240 Then
